@@ -166,6 +166,44 @@ Public Module Engine
             Case Else : MsgBox("Population Initialization unavailable for current problem")
         End Select
     End Sub
+    Public Sub TSP_InitPopulation()
+        'Each member is a random order of the city indexes 0 to AlleleCount - 1
+        Dim i As Integer, j As Integer, k As Integer, Temp As Integer
+        PopCount = CInt(F1.PopCountTB.Text)
+        ReDim PopulationP(PopCount - 1)
+        ReDim ParentPoolP(PopCount - 1)
+        ReDim NewPopulationP(PopCount - 1)
+        ReDim RouletteWheel(PopCount)
+        For i = 0 To PopCount - 1
+            PopulationP(i) = New PChromo
+            ParentPoolP(i) = New PChromo
+            NewPopulationP(i) = New PChromo
+            PopulationP(i).AlleleCount = AlleleCount
+            ReDim PopulationP(i).Alleles(AlleleCount - 1)
+            For j = 0 To AlleleCount - 1
+                PopulationP(i).Alleles(j) = j
+            Next
+            For j = AlleleCount - 1 To 1 Step -1        'Shuffle: swap each slot with a random one at or before it
+                k = RAND.Next(0, j + 1)
+                Temp = PopulationP(i).Alleles(j)
+                PopulationP(i).Alleles(j) = PopulationP(i).Alleles(k)
+                PopulationP(i).Alleles(k) = Temp
+            Next
+        Next
+    End Sub
+    Public Sub TSP_Calc_Fitnesses()
+        'The fitness is the closed tour length, the leg from the last city back to the first included.
+        'Children's arrays have one slot more, so only indexes 0 to AlleleCount - 1 are read.
+        Dim i As Integer, j As Integer
+        For i = 0 To PopCount - 1
+            With PopulationP(i)
+                .Fitness = CityDistance(.Alleles(AlleleCount - 1), .Alleles(0))
+                For j = 1 To AlleleCount - 1
+                    .Fitness += CityDistance(.Alleles(j - 1), .Alleles(j))
+                Next
+            End With
+        Next
+    End Sub
     Public Sub ProcessReports()
         'Generates progress and status reports with time and bias stats.
         Select Case CurrentProblem
@@ -332,7 +370,7 @@ Public Module Engine
             New_i = PopCount / 2
             quarter = PopCount / 4
             ' A halving search from the middle narrows down to roughly the slot containing
-            ' MyNumber; the loop below then walks down toward index 0.
+            ' MyNumber; the loops below then step to the first slot whose running total reaches it.
             Do Until Math.Abs(Old_i - New_i) <= 1
                 Old_i = New_i
                 If RouletteWheel(New_i) < MyNumber Then
@@ -342,12 +380,12 @@ Public Module Engine
                 End If
                 quarter = quarter / 2
             Loop
-            If New_i <> 0 Then
-                Do While MyNumber > RouletteWheel(New_i)
-                    New_i -= 1
-                    If New_i = 0 Then Exit Do
-                Loop
-            End If
+            Do While New_i > 0 AndAlso MyNumber <= RouletteWheel(New_i - 1)
+                New_i -= 1
+            Loop
+            Do While MyNumber > RouletteWheel(New_i)
+                New_i += 1
+            Loop
 
             ' Copies rather than assigns, so one member drawn several times yields independent
             ' parents.

@@ -1,0 +1,3 @@
+Public Class DataForm
+    Inherits System.Windows.Forms.Form
+End Class

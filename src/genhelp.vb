@@ -1,0 +1,3 @@
+Public Class genhelp
+    Inherits System.Windows.Forms.Form
+End Class
