@@ -59,6 +59,7 @@ Public Class Form1
             Dim range As New Button
             range.Text = "Range..."
             range.Tag = Op.MyCustomForm
+            AddHandler CType(Op.MyCustomForm, Form).FormClosing, AddressOf SettingsWindow_FormClosing
             range.SetBounds(222, 20 + 30 * Row, 70, 24)
             range.Parent = Group
             AddHandler range.Click, AddressOf RangeButton_Click
@@ -109,13 +110,28 @@ Public Class Form1
     End Sub
 
     Private Sub CrossoverWeightButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CrossoverWeightButton.Click
-        If CrossoverForm Is Nothing Then CrossoverForm = New CrossoverWeight
+        If CrossoverForm Is Nothing Then
+            CrossoverForm = New CrossoverWeight
+            AddHandler CrossoverForm.FormClosing, AddressOf SettingsWindow_FormClosing
+        End If
         CrossoverForm.Show()
     End Sub
 
     Private Sub MutationWeightButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MutationWeightButton.Click
-        If MutationForm Is Nothing Then MutationForm = New MutationWeight
+        If MutationForm Is Nothing Then
+            MutationForm = New MutationWeight
+            AddHandler MutationForm.FormClosing, AddressOf SettingsWindow_FormClosing
+        End If
         MutationForm.Show()
+    End Sub
+
+    'The weight windows and range panels are left through Save and Exit only, which hides them; where the window
+    'manager still shows a close box (Mono ignores CS_NOCLOSE and ControlBox), closing does the same.
+    Private Sub SettingsWindow_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+        If e.CloseReason = CloseReason.UserClosing Then
+            e.Cancel = True
+            sender.Controls("FinishedButton").PerformClick()
+        End If
     End Sub
 
     Private Sub GoButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GoButton.Click

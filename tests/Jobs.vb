@@ -142,10 +142,11 @@ Public Class Jobs
         Assert.Equal(10, swap.Weight)
         Assert.Equal(100, SelectedMutations.Cast(Of MutationOperator).Sum(Function(m) m.Weight), 6)
 
-        w.FinishedButton.PerformClick()
-        Assert.False(w.Visible)
+        w.Close()                                        'Closing saves and hides, as Save and Exit does
+        Assert.False(w.Visible Or w.IsDisposed)
         f.MutationWeightButton.PerformClick()
         Assert.Same(w, MutationForm)
+        Assert.True(w.Visible)
         f.Close()
     End Sub
 
@@ -165,7 +166,8 @@ Public Class Jobs
         Dim inversion As MutationOperator = Mutations("Inversion")
         inversion.MyButton.PerformClick()
         inversion.MyCustomForm.BotNUD.Value = 50         'Past the top of 30, so the top follows
-        inversion.MyCustomForm.FinishedButton.PerformClick()
+        inversion.MyCustomForm.Close()
+        Assert.False(inversion.MyCustomForm.IsDisposed)
         Assert.Equal(New Double() {0.5, 0.5}, inversion.Doubles)
         Assert.Null(Mutations("SingleSwap").MyButton)
         f.Close()
