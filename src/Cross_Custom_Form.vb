@@ -6,10 +6,12 @@ Public Class Cross_Custom_Form
 
     Private Doubles() As Double                     'The operator's own array, so the routines read what is saved here
 
-    Public Sub New(ByVal OperatorName As String, ByVal Doubles() As Double)
+    Public Sub New(ByVal OperatorName As String, ByVal Doubles() As Double, Optional ByVal MaxPercent As Integer = 100)
         InitializeComponent()
         Me.Doubles = Doubles
         Text = OperatorName & " Settings"
+        BotNUD.Maximum = MaxPercent         'The most of the tour that the operator's routine can take
+        TopNUD.Maximum = MaxPercent
         TopNUD.Value = Doubles(1) * 100
         BotNUD.Value = Doubles(0) * 100
     End Sub

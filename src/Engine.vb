@@ -378,6 +378,7 @@ Public Module Engine
                 Else
                     New_i -= quarter
                 End If
+                New_i = Math.Max(0, Math.Min(PopCount - 1, New_i))
                 quarter = quarter / 2
             Loop
             Do While New_i > 0 AndAlso MyNumber <= RouletteWheel(New_i - 1)

@@ -30,7 +30,10 @@ Public Class Form1
             mo.LongName = mo.ShortName
             If t <> MutationTypeEnum.SingleSwap Then
                 mo.Doubles = New Double() {0.1, 0.3}    'Range from 10% to 30% of the tour
-                mo.MyCustomForm = New Mut_Custom_Form(mo.LongName, mo.Doubles)
+                Dim MaxPercent As Integer = 100
+                If t = MutationTypeEnum.RandomSwap Then MaxPercent = 33     'RSS_GetY finds no room for the second block past a third of the tour
+                If t = MutationTypeEnum.RandomSlide Then MaxPercent = 90    'Pnt1 must stay at or below AlleleCount - 2
+                mo.MyCustomForm = New Mut_Custom_Form(mo.LongName, mo.Doubles, MaxPercent)
             End If
             AddOperator(mo, MutationGroup, Mutations.Count)
             Mutations.Add(mo, mo.ShortName)
@@ -90,11 +93,13 @@ Public Class Form1
             Op.MyLabel2.Text = ""            'The weight labels are written for chosen operators only
         End If
 
-        'The weight windows build these controls when they are first opened
+        'The weight windows build these controls when they are first opened; Auto Adjust shows a label or a text box
         If Not Op.SecondaryCB Is Nothing Then
+            Dim Auto As Boolean = If(Selected Is SelectedCrossovers, CrossoverForm.AutoCB, MutationForm.AutoCB).Checked
             Op.SecondaryCB.Checked = sender.Checked
             Op.MyTrackBar.Visible = sender.Checked
-            Op.MyLabel.Visible = sender.Checked
+            Op.MyLabel.Visible = sender.Checked And Auto
+            Op.MyTextBox.Visible = sender.Checked And Not Auto
         End If
 
         If Selected Is SelectedCrossovers Then

@@ -5,8 +5,8 @@
 Public Class Mut_Custom_Form
     Inherits Cross_Custom_Form
 
-    Public Sub New(ByVal OperatorName As String, ByVal Doubles() As Double)
-        MyBase.New(OperatorName, Doubles)
+    Public Sub New(ByVal OperatorName As String, ByVal Doubles() As Double, Optional ByVal MaxPercent As Integer = 100)
+        MyBase.New(OperatorName, Doubles, MaxPercent)
     End Sub
 
 End Class

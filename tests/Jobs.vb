@@ -114,6 +114,10 @@ Public Class Jobs
         pmx.MyTextBox.Text = "abc"
         w.EnterText(pmx.MyTextBox, EventArgs.Empty)
         Assert.Equal(2500, pmx.MyTrackBar.Value)
+        Crossovers("Cycle").SecondaryCB.Checked = True      'With Auto Adjust off a chosen row shows its text box, a dropped one nothing
+        Assert.True(Crossovers("Cycle").MyTextBox.Visible And Not Crossovers("Cycle").MyLabel.Visible)
+        pmx.SecondaryCB.Checked = False
+        Assert.False(pmx.MyTextBox.Visible Or pmx.MyLabel.Visible Or pmx.MyTrackBar.Visible)
 
         w.FinishedButton.PerformClick()
         Assert.False(w.Visible)
@@ -170,6 +174,24 @@ Public Class Jobs
         Assert.False(inversion.MyCustomForm.IsDisposed)
         Assert.Equal(New Double() {0.5, 0.5}, inversion.Doubles)
         Assert.Null(Mutations("SingleSwap").MyButton)
+
+        'A panel takes no more than its routine can: at its top both routines run on the shipped 30 cities
+        Mutation.SetMasters()
+        AlleleCount = 30
+        Dim Tour As New PChromo
+        Tour.Alleles = Enumerable.Range(0, AlleleCount).ToArray()
+        For Each Name As String In {"RandomSwap", "RandomSlide"}
+            Dim Panel As Mut_Custom_Form = Mutations(Name).MyCustomForm
+            Mutations(Name).MyButton.PerformClick()
+            Panel.TopNUD.Value = Panel.TopNUD.Maximum
+            Panel.BotNUD.Value = Panel.BotNUD.Maximum
+            Panel.FinishedButton.PerformClick()
+        Next
+        For n As Integer = 1 To 100
+            RandomSwap_Mutation(Tour)
+            RandomSlide_Mutation(Tour)
+        Next
+        Assert.Equal(Enumerable.Range(0, AlleleCount), Tour.Alleles.Take(AlleleCount).OrderBy(Function(a) a))
         f.Close()
     End Sub
 
@@ -202,7 +224,8 @@ Public Class Jobs
                         Step1 += 1
                         Select Case Step1
                             Case 5 : f.PauseButton.PerformClick()
-                            Case 6 : HeldAt = GenerationNumber : Status = f.StatusLabel.Text
+                            Case 6                  'Several ticks can come in one DoEvents: wait for the engine to take the pause
+                                If pausecounter = 0 Then Step1 = 5 Else HeldAt = GenerationNumber : Status = f.StatusLabel.Text
                             Case 10 : HeldAfter = GenerationNumber : f.PauseButton.PerformClick()
                         End Select
                         Return Step1 > 10 And GenerationNumber > HeldAt + 10

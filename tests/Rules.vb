@@ -102,22 +102,22 @@ Public Class Rules
         Assert.Equal(New Single() {0.01, 100, 25.5025}, PopulationP.Select(Function(p) p.Bias))
     End Sub
 
-    <Fact>
-    Public Sub RouletteDrawsMembersInProportionToTheirBias()
+    'Only the favoured member has a slice of the wheel; sizes 22 and 86 once stepped the search off the wheel.
+    <Theory>
+    <InlineData(4, 2)>
+    <InlineData(22, 21)>
+    <InlineData(86, 0)>
+    Public Sub RouletteDrawsMembersInProportionToTheirBias(ByVal Size As Integer, ByVal Favoured As Integer)
         RAND = New Random(3)
-        PopCount = 4
+        PopCount = Size
         RouletteWheel = New Single(PopCount) {}
-        PopulationP = {Tour(0), Tour(1), Tour(2), Tour(3)}
-        ParentPoolP = {New PChromo, New PChromo, New PChromo, New PChromo}
-        PopulationP(2).Bias = 100
-        Dim Drawn(3) As Integer
+        PopulationP = Enumerable.Range(0, Size).Select(Function(i) Tour(i)).ToArray()
+        ParentPoolP = Enumerable.Range(0, Size).Select(Function(i) New PChromo).ToArray()
+        PopulationP(Favoured).Bias = 100
         For n As Integer = 1 To 250
             DoRouletteP()
-            For Each Parent As PChromo In ParentPoolP
-                Drawn(Parent.Alleles(0)) += 1
-            Next
+            Assert.All(ParentPoolP, Sub(Parent) Assert.Equal(Favoured, Parent.Alleles(0)))
         Next
-        Assert.Equal(1000, Drawn(2))
     End Sub
 
     <Fact>
