@@ -485,11 +485,11 @@ Public Module Crossover
         queue2 = New Queue
 
         For i = 0 To peicesize - 1
-            orderarray(i) = RAND.Next(0, ordermultipletest)
+            orderarray(i) = RAND.Next(0, ordermultipletest + 1)
             If hashtable.ContainsKey(Parent1.Alleles(orderarray(i))) Then
                 foundEmpty = False
                 Do While foundEmpty = False
-                    orderarray(i) = RAND.Next(0, ordermultipletest)
+                    orderarray(i) = RAND.Next(0, ordermultipletest + 1)
                     If Not hashtable.ContainsKey(Parent1.Alleles(orderarray(i))) Then
                         randominteger = RAND.Next(1, maxSwap)
                         hashtable.Add(Parent1.Alleles(orderarray(i)), Nothing)
@@ -512,7 +512,7 @@ Public Module Crossover
 
 
         foundEmpty = False
-        Do While foundEmpty = False
+        Do While foundEmpty = False And queue2.Count > 0
             thing1 = queue2.Dequeue()
             If thing1.complete = False Then
                 For i = 1 To maxSwap
@@ -658,13 +658,13 @@ Public Module Crossover
         ' Repeatedly work on subset of alleles, for as many samples as peice size (start @ 0).
         For i = 0 To peicesize - 1
 
-            orderarray(i) = RAND.Next(0, ordermultipletest)
+            orderarray(i) = RAND.Next(0, ordermultipletest + 1)
             ' An allele already kept is redrawn, so the piece holds distinct values.
             If hashtable.ContainsKey(Parent1.Alleles(orderarray(i))) Then
                 ' If the value was the same try again.
                 foundEmpty = False
                 Do While foundEmpty = False
-                    orderarray(i) = RAND.Next(0, ordermultipletest)
+                    orderarray(i) = RAND.Next(0, ordermultipletest + 1)
                     If Not hashtable.ContainsKey(Parent1.Alleles(orderarray(i))) Then
                         ' Calculate random single swap size.
                         randominteger = RAND.Next(1, maxSwap)

@@ -176,18 +176,18 @@ Public Class CrossoverWeight
             Dim direction As Integer
             If total > 0 Then direction = 1 Else direction = -1
             total = Math.Abs(total)                                     'set total to absolute value (need the number not the sign)
-            While True
+            While total > 0
                 For Each Cross In SelectedCrossovers
                     'change the value of the other trackbars to make the value add to 100%, reduces error
                     If String.Compare(Cross.MyTrackBar.Name, sender.name) Then
+                        ' A bar pinned at 0 or 10000 cannot move and leaves the counter for the others.
                         If direction > 0 And Cross.MyTrackBar.Value <> 10000 Then
                             Cross.MyTrackBar.Value += 1
+                            total -= 1
                         ElseIf direction < 0 And Cross.MyTrackBar.Value <> 0 Then
                             Cross.MyTrackBar.Value -= 1
+                            total -= 1
                         End If
-                        ' The counter drops even when a bar is pinned at 0 or 10000 and cannot
-                        ' move, so the loop always ends, but the sum may then miss 10000.
-                        total -= 1
                     End If
                     Cross.Weight = Cross.MyTrackBar.Value / 100             'find the weight of the crossover operator and set it
                     ' The exit test sits inside the pass, so earlier operators in the list can get

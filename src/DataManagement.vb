@@ -53,27 +53,32 @@ Public Module DataManagement
         q = New Stoken
 
         Index = 1
-        With cityline
-            While Not EOF(1)
-                cityline = New Rectangle
-                ' Each line is split on spaces; tokens 1 and 2 are the city's X and Y. CInt
-                ' throws on a line whose tokens are not numeric.
-                q.load(LineInput(1), " ")
-                .X = CInt(q.GetToken(1))
-                .Y = CInt(q.GetToken(2))
-                .Width = 3
-                .Height = 3
-                ' Rectangle is a structure, so Col stores a copy and later changes to cityline
-                ' leave earlier cities untouched.
-                Col.Add(cityline)
+        Try
+            With cityline
+                While Not EOF(1)
+                    cityline = New Rectangle
+                    ' Each line is split on spaces; tokens 1 and 2 are the city's X and Y. CInt
+                    ' throws on a line whose tokens are not numeric.
+                    q.load(LineInput(1), " ")
+                    .X = CInt(q.GetToken(1))
+                    .Y = CInt(q.GetToken(2))
+                    .Width = 3
+                    .Height = 3
+                    ' Rectangle is a structure, so Col stores a copy and later changes to cityline
+                    ' leave earlier cities untouched.
+                    Col.Add(cityline)
 
-                dc.DrawRectangle(DPen, cityline)
-                ' Keeps the form painting while a large file is read line by line.
-                Application.DoEvents()
+                    dc.DrawRectangle(DPen, cityline)
+                    ' Keeps the form painting while a large file is read line by line.
+                    Application.DoEvents()
 
-                Index += 1
-            End While
-        End With
+                    Index += 1
+                End While
+            End With
+        Catch
+            FileClose(1)        'Else file number 1 stays open and the next load cannot open it
+            Throw
+        End Try
 
         ReDim Cities(Col.Count)
         Index = 0
@@ -117,6 +122,8 @@ Public Module DataManagement
         DFile(0) = 1
         ' Closes file number 1, the handle opened by FileOpen above.
         FileClose(DFile)
+        DPen.Dispose()
+        dc.Dispose()
 
         'End of City Load
 

@@ -39,8 +39,11 @@ Public Module Diagrams
         DPen = New Drawing.Pen(Drawing.Color.Red, 1)
         ' dc is declared As Object, so DrawLines and DrawRectangles are resolved at run time.
         dc.DrawLines(DPen, mypoints)
+        DPen.Dispose()
         DPen = New Drawing.Pen(Drawing.Color.Blue, 1)
         dc.DrawRectangles(DPen, myrect)
+        DPen.Dispose()
+        dc.Dispose()
     End Sub
 
 End Module

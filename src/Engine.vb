@@ -445,6 +445,7 @@ Public Module Engine
             End If
         Next
         RangeDiff = MaxFit - MinFit
+        If RangeDiff = 0 Then RangeDiff = 1     'All fitnesses equal: every member gets the same bias
 
         'Set BestChromoP and biases of populationP members
         If MinMax = MinMaxEnum.Max Then

@@ -137,12 +137,11 @@ Public Module Globals
         Public Bias As Single
 
         ''' <summary>
-        ''' Orders by ascending Fitness, so a sorted array puts the lowest fitness first. The
-        ''' argument is cast to PChromo before anything else, so only PChromo arguments can be
-        ''' compared.
+        ''' Orders by ascending Fitness, so a sorted array puts the lowest fitness first. Any
+        ''' Chromo, permutation or bit string, can be compared.
         ''' </summary>
         Public Function CompareTo(ByVal obj As Object) As Integer Implements System.IComparable.CompareTo
-            Dim x As PChromo = DirectCast(obj, PChromo)
+            Dim x As Chromo = DirectCast(obj, Chromo)
 
             If IsDBNull(obj) Then
                 Return 1

@@ -405,11 +405,11 @@ Public Module Mutation
 
         ' 3) We've got the input ranges.  The scope is a value between what we can
         ' pick between.  This value must be adjusted to what really we can pick it from.
-        SwapChoice = RAND.Next(0, TempCrossOverPoint + TotalHoles - 1)
+        SwapChoice = RAND.Next(0, TempCrossOverPoint + TotalHoles)
 
-        ' Draws fall in 0 to TempCrossOverPoint + TotalHoles - 2, and Next throws when that sum is
-        ' 0. Example: 10 alleles, size 2, XPos 3 gives ColStart 2, end 4 and 4 holes. Draws 0 and
-        ' 1 return directly, 2 to 4 map to 5 to 7.
+        ' Draws fall in 0 to TempCrossOverPoint + TotalHoles - 1, one for each free start. Example:
+        ' 10 alleles, size 2, XPos 3 gives ColStart 2, end 4 and 4 holes. Draws 0 and 1 return
+        ' directly, 2 to 5 map to 5 to 8.
         If SwapChoice < TempCrossOverPoint Then
             ' check whether the allele selected is between the first or second part.
             ' if the first part, copy the row.
@@ -483,13 +483,13 @@ Public Module Mutation
             Dim Done As Boolean = False
             ' AttachPoint random pair exchanges shuffle the block.
             For Count = 0 To AttachPoint - 1
-                BaseValue = RAND.Next(0, AttachPoint - 1)
-                LookupValue = RAND.Next(0, AttachPoint - 1)
+                BaseValue = RAND.Next(0, AttachPoint)
+                LookupValue = RAND.Next(0, AttachPoint)
                 ' Its obvious why we have to do this, but it causes a problem of when
                 ' we come across a similar pair we have to continue to generate new ones
                 If LookupValue = BaseValue Then
                     Do While Not Done
-                        LookupValue = RAND.Next(0, AttachPoint - 1)
+                        LookupValue = RAND.Next(0, AttachPoint)
                         If LookupValue <> BaseValue Then Done = True
                     Loop
                 End If

@@ -174,10 +174,11 @@ Public Class MutationWeight
                 If String.Compare(g.MyTrackBar.Name, sender.name) <> 0 Then
                     If inc > 0 And (g.MyTrackBar.Value <> 10000) Then
                         g.MyTrackBar.Value += 1
+                        extra -= 1
                     ElseIf inc < 0 And (g.MyTrackBar.Value <> 0) Then
                         g.MyTrackBar.Value -= 1
+                        extra -= 1
                     End If
-                    extra -= 1
                 End If
                 g.Weight = g.MyTrackBar.Value / 100
                 ' Stop in the middle of a pass once the whole difference is spent.

@@ -105,6 +105,10 @@ Public Class Jobs
         Scroll(pmx.MyTrackBar)
         Assert.Equal(60, pmx.Weight)
         Assert.Equal(100, SelectedCrossovers.Cast(Of CrossoverOperator).Sum(Function(c) c.Weight), 6)
+        pmx.MyTrackBar.Value = 9900                         'Order X reaches 0 on the way, and the rest is taken from the others
+        Crossovers("Order_X").MyTrackBar.Value = 100
+        Scroll(pmx.MyTrackBar)
+        Assert.Equal(100, SelectedCrossovers.Cast(Of CrossoverOperator).Sum(Function(c) c.Weight), 6)
 
         w.AutoCB.Checked = False
         Assert.True(pmx.MyTextBox.Visible)
@@ -144,6 +148,10 @@ Public Class Jobs
         swap.MyTrackBar.Value = 1000
         Scroll(swap.MyTrackBar)
         Assert.Equal(10, swap.Weight)
+        Assert.Equal(100, SelectedMutations.Cast(Of MutationOperator).Sum(Function(m) m.Weight), 6)
+        swap.MyTrackBar.Value = 9900                        'Insertion reaches 0 on the way, and the rest is taken from Scramble
+        Mutations("Insertion").MyTrackBar.Value = 100
+        Scroll(swap.MyTrackBar)
         Assert.Equal(100, SelectedMutations.Cast(Of MutationOperator).Sum(Function(m) m.Weight), 6)
 
         w.Close()                                        'Closing saves and hides, as Save and Exit does

@@ -44,6 +44,10 @@ Public Class Rules
             OrderSingleCrossover(c1, p1, p2) : AssertTour(c1)
             OrderMultipleCrossover(c1, p1, p2) : AssertTour(c1)
         Next
+        For Each AlleleCount In {3, 8}                  'A piece of no allele or one once emptied the queue
+            Dim c As PChromo = NewChild()
+            OrderMultipleCrossover(c, RandomTour(), RandomTour()) : AssertTour(c)
+        Next
     End Sub
 
     <Fact>
@@ -67,6 +71,8 @@ Public Class Rules
                 AssertTour(c)
             Next
         Next
+        AlleleCount = 10        'RandomSwap's second block of 2 beside one at 3 may start at 0, 1 and 5 to 8, the last one too
+        Assert.Equal({0, 1, 5, 6, 7, 8}, Enumerable.Range(1, 200).Select(Function(n) CInt(RSS_GetY(2, 3))).Distinct().OrderBy(Function(s) s))
     End Sub
 
     'Four cities on a 3 by 4 rectangle: its sides are 3 and 4 and its diagonals 5.
@@ -100,6 +106,11 @@ Public Class Rules
         Process_Fitness_And_BiasP()
         Assert.Equal(18, BestChromoP.Fitness)
         Assert.Equal(New Single() {0.01, 100, 25.5025}, PopulationP.Select(Function(p) p.Bias))
+
+        PopulationP = {Tour(0, 1, 2, 3), Tour(1, 2, 3, 0)}     'Equal lengths, as a converged population has, give equal biases
+        PopCount = 2
+        Process_Fitness_And_BiasP()
+        Assert.Equal(New Single() {0.01, 0.01}, PopulationP.Select(Function(p) p.Bias))
     End Sub
 
     'Only the favoured member has a slice of the wheel; sizes 22 and 86 once stepped the search off the wheel.
@@ -123,6 +134,11 @@ Public Class Rules
     <Fact>
     Public Sub LoadingTheDataSetFillsTheCitiesAndASymmetricDistanceTable()
         Jobs.StartMainWindow()
+        Dim Good As String = F1.DataSourceTB.Text
+        IO.File.WriteAllText(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "DataSets", "TSP", "Header.txt"), "X Y" & vbLf & "1 2" & vbLf)
+        F1.DataSourceTB.Text = Good.Replace("Cities30.txt", "Header.txt")
+        Assert.Throws(Of InvalidCastException)(Sub() TSP_Load_Data())
+        F1.DataSourceTB.Text = Good                     'A file that failed to load leaves none open for the next load
         TSP_Load_Data()
         Assert.Equal(30, AlleleCount)
         For i As Integer = 0 To AlleleCount - 1
