@@ -473,9 +473,9 @@ Public Module Crossover
         Dim queue2 As Queue
         Dim hashtable As Hashtable
         Dim orderarray() As Integer
-        Dim thing1 As Crossover.OrderMultipleCollection1
+        Dim keptallele As Crossover.OrderMultipleCollection1
 
-        thing1 = New OrderMultipleCollection1
+        keptallele = New OrderMultipleCollection1
         peicesize = 0.2 * ordermultipletest
         ReDim orderarray(peicesize - 1)
         foundEmpty = False
@@ -493,58 +493,58 @@ Public Module Crossover
                     If Not hashtable.ContainsKey(Parent1.Alleles(orderarray(i))) Then
                         randominteger = RAND.Next(1, maxSwap)
                         hashtable.Add(Parent1.Alleles(orderarray(i)), Nothing)
-                        thing1 = New OrderMultipleCollection1
-                        thing1.value = Parent1.Alleles(orderarray(i))
-                        thing1.swapsize = randominteger
-                        queue2.Enqueue(thing1)
+                        keptallele = New OrderMultipleCollection1
+                        keptallele.value = Parent1.Alleles(orderarray(i))
+                        keptallele.swapsize = randominteger
+                        queue2.Enqueue(keptallele)
                         foundEmpty = True
                     End If
                 Loop
             Else
                 randominteger = RAND.Next(1, maxSwap)
                 hashtable.Add(Parent1.Alleles(orderarray(i)), Nothing)
-                thing1 = New OrderMultipleCollection1
-                thing1.value = Parent1.Alleles(orderarray(i))
-                thing1.swapsize = randominteger
-                queue2.Enqueue(thing1)
+                keptallele = New OrderMultipleCollection1
+                keptallele.value = Parent1.Alleles(orderarray(i))
+                keptallele.swapsize = randominteger
+                queue2.Enqueue(keptallele)
             End If
         Next
 
 
         foundEmpty = False
         Do While foundEmpty = False And queue2.Count > 0
-            thing1 = queue2.Dequeue()
-            If thing1.complete = False Then
+            keptallele = queue2.Dequeue()
+            If keptallele.complete = False Then
                 For i = 1 To maxSwap
-                    If ((thing1.x - totalshift) <= ordermultipletest) Then
-                        If Not hashtable.Contains(thing1.x + i) And thing1.rightmoves = True Then
-                            If hashtable.ContainsKey(Parent1.Alleles(thing1.x + i)) Then
-                                thing1.rightmoves = False
+                    If ((keptallele.x - totalshift) <= ordermultipletest) Then
+                        If Not hashtable.Contains(keptallele.x + i) And keptallele.rightmoves = True Then
+                            If hashtable.ContainsKey(Parent1.Alleles(keptallele.x + i)) Then
+                                keptallele.rightmoves = False
                             Else
-                                hashtable.Add(Parent1.Alleles(thing1.x + i), Nothing)
+                                hashtable.Add(Parent1.Alleles(keptallele.x + i), Nothing)
                             End If
                         End If
-                    ElseIf ((thing1.x - totalshift) < 0) Then
-                        thing1.rightmoves = False
-                        thing1.leftmoves = False
-                        thing1.complete = True
+                    ElseIf ((keptallele.x - totalshift) < 0) Then
+                        keptallele.rightmoves = False
+                        keptallele.leftmoves = False
+                        keptallele.complete = True
                     Else
-                        If hashtable.ContainsKey(Parent1.Alleles(thing1.x - totalshift)) And thing1.leftmoves = True Then
-                            thing1.rightmoves = False
-                            If hashtable.ContainsKey(Parent1.Alleles(thing1.x - totalshift)) Then
-                                thing1.leftmoves = False
-                                thing1.complete = True
+                        If hashtable.ContainsKey(Parent1.Alleles(keptallele.x - totalshift)) And keptallele.leftmoves = True Then
+                            keptallele.rightmoves = False
+                            If hashtable.ContainsKey(Parent1.Alleles(keptallele.x - totalshift)) Then
+                                keptallele.leftmoves = False
+                                keptallele.complete = True
                             Else
-                                hashtable.Add(Parent1.Alleles(thing1.x - totalshift), Nothing)
+                                hashtable.Add(Parent1.Alleles(keptallele.x - totalshift), Nothing)
                                 totalshift = totalshift + 1
                             End If
                         End If
                     End If
                 Next
-                If thing1.swapsize = i Then
-                    thing1.complete = True
-                    thing1.leftmoves = False
-                    thing1.rightmoves = False
+                If keptallele.swapsize = i Then
+                    keptallele.complete = True
+                    keptallele.leftmoves = False
+                    keptallele.rightmoves = False
                 End If
             End If
             If queue2.Count = 1 Then

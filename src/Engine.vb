@@ -237,10 +237,10 @@ Public Module Engine
         ' rewritten.
         For i = 0 To PopCount - 2 Step 2
             'Set the parents
-            Static Veez As BitChromo
-            Static Xeez As BitChromo
-            Veez = ParentPoolB(i)
-            Xeez = ParentPoolB(i + 1)
+            Static Parent1 As BitChromo
+            Static Parent2 As BitChromo
+            Parent1 = ParentPoolB(i)
+            Parent2 = ParentPoolB(i + 1)
             Select Case CrossOverType             'Produce the children chromosomes
                 Case CrossoverTypeEnum.Cycle
                 Case CrossoverTypeEnum.Edge_Recombination
@@ -249,8 +249,8 @@ Public Module Engine
                 Case CrossoverTypeEnum.PMX
 
                 Case CrossoverTypeEnum.None
-                    child1.setTo(Veez)
-                    child2.setTo(Xeez)
+                    child1.setTo(Parent1)
+                    child2.setTo(Parent2)
             End Select
 
             'Mutate the children chromosomes
@@ -283,29 +283,29 @@ Public Module Engine
         ' population, so the next pair can overwrite them safely.
         For i = 0 To PopCount - 2 Step 2
             'Set the parents
-            Static Veez As PChromo
-            Static Xeez As PChromo
-            Veez = ParentPoolP(i)
-            Xeez = ParentPoolP(i + 1)
+            Static Parent1 As PChromo
+            Static Parent2 As PChromo
+            Parent1 = ParentPoolP(i)
+            Parent2 = ParentPoolP(i + 1)
 
             Select Case CrossOverType             'Produce the children chromosomes
                 Case CrossoverTypeEnum.Cycle
-                    Permutation_Cycle(child1, child2, Veez, Xeez)
+                    Permutation_Cycle(child1, child2, Parent1, Parent2)
                 Case CrossoverTypeEnum.Edge_Recombination
                     ' Edge recombination and PMX each produce one child, so they run twice
                     ' with the parent order swapped.
-                    Permutation_EdgeRecombination(child1, Veez, Xeez)
-                    Permutation_EdgeRecombination(child2, Xeez, Veez)
+                    Permutation_EdgeRecombination(child1, Parent1, Parent2)
+                    Permutation_EdgeRecombination(child2, Parent2, Parent1)
                 Case CrossoverTypeEnum.Order_1
-                    Permutation_Order_1(child1, child2, Veez, Xeez)
+                    Permutation_Order_1(child1, child2, Parent1, Parent2)
                 Case CrossoverTypeEnum.Order_X
-                    Permutation_Order_X(child1, child2, Veez, Xeez)
+                    Permutation_Order_X(child1, child2, Parent1, Parent2)
                 Case CrossoverTypeEnum.PMX
-                    Permutation_PMX(child1, Veez, Xeez)
-                    Permutation_PMX(child2, Xeez, Veez)
+                    Permutation_PMX(child1, Parent1, Parent2)
+                    Permutation_PMX(child2, Parent2, Parent1)
                 Case CrossoverTypeEnum.None
-                    child1.setTo(Veez)
-                    child2.setTo(Xeez)
+                    child1.setTo(Parent1)
+                    child2.setTo(Parent2)
             End Select
 
             'Mutate the children chromosomes

@@ -111,9 +111,9 @@ Public Module Mutation
     '
     Public Sub RandomSlide_Mutation(ByRef Child1 As PChromo)
         Dim SubmitBackwards As Boolean
-        Dim Pnt1 As Integer, Pnt2 As Integer, Slide As Integer ' Length and last point of the Slide Sequence and the
+        Dim Len1 As Integer, Pnt2 As Integer, Slide As Integer ' Length and last point of the Slide Sequence and the
         ' amount to Slide it by.
-        Dim Len1 As Integer ' First point of the Slide Sequence
+        Dim Pnt1 As Integer ' First point of the Slide Sequence
         Dim SlideLeft As Integer, SlideRight As Integer
         Dim TempChromo As PChromo
         Dim Used() As Boolean
@@ -131,22 +131,21 @@ Public Module Mutation
         ' Next(0, 2) returns 0 or 1, so each direction is equally likely.
         SubmitBackwards = CBool(RAND.Next(0, 2))
 
-        ' Pnt1 ends up as the number of alleles moved in both directions, and Pnt1 = 0 leaves the
+        ' Len1 ends up as the number of alleles moved in both directions, and Len1 = 0 leaves the
         ' chromosome unchanged. It must stay at or below AlleleCount - 2 so the bounds of the Next
         ' calls below stay ordered.
-        Pnt1 = RAND.Next(CType(RandomSlide_Master.Doubles(0) * AlleleCount, Integer), CType(RandomSlide_Master.Doubles(1) * AlleleCount, Integer))
+        Len1 = RAND.Next(CType(RandomSlide_Master.Doubles(0) * AlleleCount, Integer), CType(RandomSlide_Master.Doubles(1) * AlleleCount, Integer))
         'The segment being moved, not the ending pointer 
         If SubmitBackwards Then
-            ' Backwards: the moved segment runs from Len1 to Pnt2, and Len1 works as its start
-            ' despite the name.
-            Pnt2 = RAND.Next(Pnt1, AlleleCount - 2)
-            Len1 = Pnt2 - Pnt1 + 1
+            ' Backwards: the moved segment runs from Pnt1 to Pnt2.
+            Pnt2 = RAND.Next(Len1, AlleleCount - 2)
+            Pnt1 = Pnt2 - Len1 + 1
         Else
-            ' Forwards: Len1 is the segment start, from 1 to AlleleCount - Pnt1 - 1, and Pnt2 its
+            ' Forwards: Pnt1 is the segment start, from 1 to AlleleCount - Len1 - 1, and Pnt2 its
             ' last index.
-            Len1 = RAND.Next(1, AlleleCount - Pnt1)
+            Pnt1 = RAND.Next(1, AlleleCount - Len1)
             'The starting, not ending pointer
-            Pnt2 = Len1 + Pnt1 - 1
+            Pnt2 = Pnt1 + Len1 - 1
         End If
         '
         ' Then we decide where to slide it to, ensuring that it remains within
@@ -157,23 +156,23 @@ Public Module Mutation
             ' passes AlleleCount - 1.
             Slide = RAND.Next(1, AlleleCount - Pnt2)
         Else
-            ' Slide can be at most Len1, so the segment's new start Len1 - Slide never goes below
+            ' Slide can be at most Pnt1, so the segment's new start Pnt1 - Slide never goes below
             ' 0.
-            Slide = RAND.Next(1, Len1 + 1)
+            Slide = RAND.Next(1, Pnt1 + 1)
         End If
 
         '
         ' slide is a positive number.
         '
         If SubmitBackwards Then
-            ' Example: 10 alleles, Pnt1 = 3, Pnt2 = 5, Len1 = 3, Slide = 2 gives SlideRight = 5
+            ' Example: 10 alleles, Len1 = 3, Pnt1 = 3, Pnt2 = 5, Slide = 2 gives SlideRight = 5
             ' and SlideLeft = 7. The result is 0 1 2 6 7 3 4 5 8 9.
-            SlideRight = (Len1 + Slide)
+            SlideRight = (Pnt1 + Slide)
             SlideLeft = (Pnt2 + Slide)
         Else
-            ' Example: 10 alleles, Pnt1 = 3, Len1 = 4, Pnt2 = 6, Slide = 2 gives SlideRight = 2
+            ' Example: 10 alleles, Len1 = 3, Pnt1 = 4, Pnt2 = 6, Slide = 2 gives SlideRight = 2
             ' and SlideLeft = 4. The result is 0 1 4 5 6 2 3 7 8 9.
-            SlideRight = (Len1 - Slide)
+            SlideRight = (Pnt1 - Slide)
             SlideLeft = (Pnt2 - Slide)
         End If
 
@@ -188,7 +187,7 @@ Public Module Mutation
         ' ReDim takes an upper bound, so Used has AlleleCount + 1 slots. Only the alleles of the
         ' moving segment are marked, so step E can skip them.
         For S = 0 To AlleleCount - 1
-            If S >= Len1 And S <= Pnt2 Then
+            If S >= Pnt1 And S <= Pnt2 Then
                 Used(S) = True
             Else
                 Used(S) = False
@@ -226,7 +225,7 @@ Public Module Mutation
         Else
             ' S1 is left just past the segment's new end, where step E continues.
             S1 = SlideRight
-            SP = Len1
+            SP = Pnt1
             For S = SlideRight To SlideLeft
                 TempChromo.Alleles(S1) = Child1.Alleles(SP)
                 S1 = S1 + 1
