@@ -27,7 +27,6 @@ Public Module DataManagement
         Dim x2 As Integer
         Dim y1 As Integer
         Dim y2 As Integer
-        Dim DFile() As Integer
         Dim i As Integer
         Dim j As Integer
         Dim q As Stoken
@@ -118,10 +117,8 @@ Public Module DataManagement
                 End If
             Next
         Next
-        ReDim DFile(0)
-        DFile(0) = 1
         ' Closes file number 1, the handle opened by FileOpen above.
-        FileClose(DFile)
+        FileClose(1)
         DPen.Dispose()
         dc.Dispose()
 

@@ -89,8 +89,7 @@ Public Class Stoken
 
     End Function
     Public Function GetTotal() As Integer
-        Dim z As Integer = total
-        Return (z)
+        Return total
     End Function
     ''' <summary>
     ''' Removes every space inside tokens 1 to total. For example "a b " becomes "ab".
@@ -120,9 +119,8 @@ Public Class Stoken
     ''' x is 1-based. Indexes above GetTotal return whatever an earlier load left, or Nothing.
     ''' </summary>
     Public Function GetToken(ByVal x As Integer) As String
-        Dim z As String = tokens(x)
         ' Maybe put in a changable basis for the array later but it would become tricky.
-        Return (z)
+        Return tokens(x)
     End Function
 
 End Class
