@@ -74,9 +74,8 @@ Public Module DataManagement
                     Index += 1
                 End While
             End With
-        Catch
-            FileClose(1)        'Else file number 1 stays open and the next load cannot open it
-            Throw
+        Finally
+            FileClose(1)        'Closes file number 1, the handle opened by FileOpen above, also when a line fails to load
         End Try
 
         ReDim Cities(Col.Count)
@@ -117,8 +116,6 @@ Public Module DataManagement
                 End If
             Next
         Next
-        ' Closes file number 1, the handle opened by FileOpen above.
-        FileClose(1)
         DPen.Dispose()
         dc.Dispose()
 
